@@ -134,11 +134,10 @@ Public Class Form1
                                     befehl = verbindung.CreateCommand()
                                     befehl.CommandText = "INSERT INTO daten (datum, name, aktiv, leerlauf) VALUES (@datum, @name, @aktiv, @leerlauf)"
 
-                                    ' The date is stored as text in the current culture's format.
-                                    ' The range queries pass CStr of a DateTime, so both sides
-                                    ' must keep this same format, and BETWEEN compares them as
+                                    ' The date is stored as text that sorts by time; the range
+                                    ' queries pass the same format, and BETWEEN compares them as
                                     ' text.
-                                    befehl.Parameters.AddWithValue("@datum", Now.ToString)
+                                    befehl.Parameters.AddWithValue("@datum", Now.ToString("yyyy-MM-dd HH:mm:ss"))
                                     befehl.Parameters.AddWithValue("@name", username)
                                     befehl.Parameters.AddWithValue("@aktiv", aktivstatus)
                                     befehl.Parameters.AddWithValue("@leerlauf", umrechnung)
@@ -181,7 +180,7 @@ Public Class Form1
                                     befehl = verbindung.CreateCommand()
                                     befehl.CommandText = "INSERT INTO daten (datum, name, aktiv, leerlauf) VALUES (@datum, @name, @aktiv, @leerlauf)"
 
-                                    befehl.Parameters.AddWithValue("@datum", Now.ToString)
+                                    befehl.Parameters.AddWithValue("@datum", Now.ToString("yyyy-MM-dd HH:mm:ss"))
                                     befehl.Parameters.AddWithValue("@name", username)
                                     befehl.Parameters.AddWithValue("@aktiv", aktivstatus)
                                     befehl.Parameters.AddWithValue("@leerlauf", umrechnung)
@@ -275,8 +274,8 @@ Public Class Form1
 
                 befehl.CommandText = "select * from daten where name = @name and datum between @von and @bis "
                 befehl.Parameters.AddWithValue("@name", auswahl)
-                befehl.Parameters.AddWithValue("@von", CStr(Datum_alt))
-                befehl.Parameters.AddWithValue("@bis", CStr(Datum_neu))
+                befehl.Parameters.AddWithValue("@von", Datum_alt.ToString("yyyy-MM-dd HH:mm:ss"))
+                befehl.Parameters.AddWithValue("@bis", Datum_neu.ToString("yyyy-MM-dd HH:mm:ss"))
 
                 befehl.ExecuteNonQuery()
 
@@ -513,8 +512,8 @@ Public Class Form1
             befehl = verbindung.CreateCommand()
 
             befehl.CommandText = "select * from daten where datum between @von and @bis "
-            befehl.Parameters.AddWithValue("@von", CStr(Datum_alt))
-            befehl.Parameters.AddWithValue("@bis", CStr(Datum_neu))
+            befehl.Parameters.AddWithValue("@von", Datum_alt.ToString("yyyy-MM-dd HH:mm:ss"))
+            befehl.Parameters.AddWithValue("@bis", Datum_neu.ToString("yyyy-MM-dd HH:mm:ss"))
 
             befehl.ExecuteNonQuery()
 
