@@ -53,159 +53,162 @@ Public Class Form1
         verbindung.Open()
 
 
-        ' Starts at 1 to skip the header line of the quser output.
-        For i = 1 To zeilen.Count - 1
+        Try
+            ' Starts at 1 to skip the header line of the quser output.
+            For i = 1 To zeilen.Count - 1
 
-            aktivstatus = "inaktiv"
-            username = ""
+                aktivstatus = "inaktiv"
+                username = ""
 
-            Dim stringx As String
-            stringx = zeilen(i)
-            Dim spalte As Integer
-            spalte = 0
+                Dim stringx As String
+                stringx = zeilen(i)
+                Dim spalte As Integer
+                spalte = 0
 
-            Dim Erfassungsstring As String
-            ' The current session's line starts with ">", which would otherwise stick to the user
-            ' name.
-            Erfassungsstring = stringx.Replace(">", "").Trim
+                Dim Erfassungsstring As String
+                ' The current session's line starts with ">", which would otherwise stick to the user
+                ' name.
+                Erfassungsstring = stringx.Replace(">", "").Trim
 
-            ' Runs of spaces give empty cells, which are skipped, so spalte counts only real
-            ' columns.
-            Dim Zelle As String() = Erfassungsstring.Split(" ")
+                ' Runs of spaces give empty cells, which are skipped, so spalte counts only real
+                ' columns.
+                Dim Zelle As String() = Erfassungsstring.Split(" ")
 
-            Dim Tage() As String
-            Dim umrechnung As Integer
-            umrechnung = 0
-
-
-            For s = 0 To Zelle.Length - 1
+                Dim Tage() As String
+                Dim umrechnung As Integer
                 umrechnung = 0
-                If Zelle(s) Is Nothing Or Zelle(s) = " " Then
-                Else
-                    If spalte = 0 Then
-                        username = Zelle(s)
-                        ' The whole line is searched case-insensitively; any line without "akti"
-                        ' stays "inaktiv".
-                        If Erfassungsstring.ToLower.Contains("akti") Then
-                            aktivstatus = "aktiv"
-                        End If
-                    End If
 
-                    If Zelle(s) = "" Then
+
+                For s = 0 To Zelle.Length - 1
+                    umrechnung = 0
+                    If Zelle(s) Is Nothing Or Zelle(s) = " " Then
                     Else
-                        umrechnung = 0
-
-                        ' In an active session the idle time is the fifth column. A session
-                        ' without a session name has one column less, so its idle time is the
-                        ' fourth (the spalte = 3 branch below).
-                        If (spalte = 4) And (aktivstatus = "aktiv") Then
-                            leerlauf = Zelle(s)
-
-                            ' "." means no idle time.
-                            If leerlauf = "." Then
-                                leerlauf = "0"
-
-                            ElseIf leerlauf.Contains("+") Then
-                                ' "D+H:MM" is days plus hours and minutes, e.g. "1+02:30" gives
-                                ' 1*1440 + 2*60 + 30 = 1590 minutes.
-                                Tage = Split(leerlauf, "+")
-                                If Tage(0) Is Nothing Then
-                                Else
-                                    umrechnung = CInt(Tage(0)) * 24 * 60
-                                End If
-                                Tage = Split(Tage(1), ":")
-                                umrechnung = umrechnung + (CInt(Tage(0)) * 60) + CInt(Tage(1))
-                            ElseIf (leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
-                                ' "H:MM", e.g. "2:05" gives 125 minutes. A bare number is already
-                                ' minutes.
-                                Tage = Split(leerlauf, ":")
-                                umrechnung = (CInt(Tage(0)) * 60) + CInt(Tage(1))
-                            ElseIf (Not leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
-                                umrechnung = CInt(leerlauf)
+                        If spalte = 0 Then
+                            username = Zelle(s)
+                            ' The whole line is searched case-insensitively; any line without "akti"
+                            ' stays "inaktiv".
+                            If Erfassungsstring.ToLower.Contains("akti") Then
+                                aktivstatus = "aktiv"
                             End If
-
-
-                            If username.Length > 0 Then
-                                Try
-
-
-                                    Dim befehl As SQLiteCommand
-
-                                    befehl = verbindung.CreateCommand()
-                                    befehl.CommandText = "INSERT INTO daten (datum, name, aktiv, leerlauf) VALUES (@datum, @name, @aktiv, @leerlauf)"
-
-                                    ' The date is stored as text that sorts by time; the range
-                                    ' queries pass the same format, and BETWEEN compares them as
-                                    ' text.
-                                    befehl.Parameters.AddWithValue("@datum", Now.ToString("yyyy-MM-dd HH:mm:ss"))
-                                    befehl.Parameters.AddWithValue("@name", username)
-                                    befehl.Parameters.AddWithValue("@aktiv", aktivstatus)
-                                    befehl.Parameters.AddWithValue("@leerlauf", umrechnung)
-
-                                    befehl.ExecuteNonQuery()
-
-                                    befehl.Dispose()
-
-                                Catch ex As Exception
-                                    MsgBox(ex.Message)
-
-                                End Try
-
-                            End If
-                        ElseIf (spalte = 3) And (aktivstatus = "inaktiv") Then
-                            leerlauf = Zelle(s)
-
-                            If leerlauf.Contains("+") Then
-                                Tage = Split(leerlauf, "+")
-                                If Tage(0) Is Nothing Then
-                                Else
-                                    umrechnung = CInt(Tage(0)) * 24 * 60
-                                End If
-                                Tage = Split(Tage(1), ":")
-                                umrechnung = umrechnung + (CInt(Tage(0)) * 60) + CInt(Tage(1))
-                            ElseIf (leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
-                                Tage = Split(leerlauf, ":")
-                                umrechnung = (CInt(Tage(0)) * 60) + CInt(Tage(1))
-                            ElseIf (Not leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
-                                umrechnung = CInt(leerlauf)
-                            End If
-
-
-                            If username.Length > 0 Then
-                                Try
-
-
-                                    Dim befehl As SQLiteCommand
-
-                                    befehl = verbindung.CreateCommand()
-                                    befehl.CommandText = "INSERT INTO daten (datum, name, aktiv, leerlauf) VALUES (@datum, @name, @aktiv, @leerlauf)"
-
-                                    befehl.Parameters.AddWithValue("@datum", Now.ToString("yyyy-MM-dd HH:mm:ss"))
-                                    befehl.Parameters.AddWithValue("@name", username)
-                                    befehl.Parameters.AddWithValue("@aktiv", aktivstatus)
-                                    befehl.Parameters.AddWithValue("@leerlauf", umrechnung)
-
-                                    befehl.ExecuteNonQuery()
-
-                                    befehl.Dispose()
-
-                                Catch ex As Exception
-                                    MsgBox(ex.Message)
-
-                                End Try
-
-                            End If
-
                         End If
 
+                        If Zelle(s) = "" Then
+                        Else
+                            umrechnung = 0
 
-                        spalte = spalte + 1
+                            ' In an active session the idle time is the fifth column. A session
+                            ' without a session name has one column less, so its idle time is the
+                            ' fourth (the spalte = 3 branch below).
+                            If (spalte = 4) And (aktivstatus = "aktiv") Then
+                                leerlauf = Zelle(s)
+
+                                ' "." means no idle time.
+                                If leerlauf = "." Then
+                                    leerlauf = "0"
+
+                                ElseIf leerlauf.Contains("+") Then
+                                    ' "D+H:MM" is days plus hours and minutes, e.g. "1+02:30" gives
+                                    ' 1*1440 + 2*60 + 30 = 1590 minutes.
+                                    Tage = Split(leerlauf, "+")
+                                    If Tage(0) Is Nothing Then
+                                    Else
+                                        umrechnung = CInt(Tage(0)) * 24 * 60
+                                    End If
+                                    Tage = Split(Tage(1), ":")
+                                    umrechnung = umrechnung + (CInt(Tage(0)) * 60) + CInt(Tage(1))
+                                ElseIf (leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
+                                    ' "H:MM", e.g. "2:05" gives 125 minutes. A bare number is already
+                                    ' minutes.
+                                    Tage = Split(leerlauf, ":")
+                                    umrechnung = (CInt(Tage(0)) * 60) + CInt(Tage(1))
+                                ElseIf (Not leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
+                                    umrechnung = CInt(leerlauf)
+                                End If
+
+
+                                If username.Length > 0 Then
+                                    Try
+
+
+                                        Dim befehl As SQLiteCommand
+
+                                        befehl = verbindung.CreateCommand()
+                                        befehl.CommandText = "INSERT INTO daten (datum, name, aktiv, leerlauf) VALUES (@datum, @name, @aktiv, @leerlauf)"
+
+                                        ' The date is stored as text that sorts by time; the range
+                                        ' queries pass the same format, and BETWEEN compares them as
+                                        ' text.
+                                        befehl.Parameters.AddWithValue("@datum", Now.ToString("yyyy-MM-dd HH:mm:ss"))
+                                        befehl.Parameters.AddWithValue("@name", username)
+                                        befehl.Parameters.AddWithValue("@aktiv", aktivstatus)
+                                        befehl.Parameters.AddWithValue("@leerlauf", umrechnung)
+
+                                        befehl.ExecuteNonQuery()
+
+                                        befehl.Dispose()
+
+                                    Catch ex As Exception
+                                        MsgBox(ex.Message)
+
+                                    End Try
+
+                                End If
+                            ElseIf (spalte = 3) And (aktivstatus = "inaktiv") Then
+                                leerlauf = Zelle(s)
+
+                                If leerlauf.Contains("+") Then
+                                    Tage = Split(leerlauf, "+")
+                                    If Tage(0) Is Nothing Then
+                                    Else
+                                        umrechnung = CInt(Tage(0)) * 24 * 60
+                                    End If
+                                    Tage = Split(Tage(1), ":")
+                                    umrechnung = umrechnung + (CInt(Tage(0)) * 60) + CInt(Tage(1))
+                                ElseIf (leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
+                                    Tage = Split(leerlauf, ":")
+                                    umrechnung = (CInt(Tage(0)) * 60) + CInt(Tage(1))
+                                ElseIf (Not leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
+                                    umrechnung = CInt(leerlauf)
+                                End If
+
+
+                                If username.Length > 0 Then
+                                    Try
+
+
+                                        Dim befehl As SQLiteCommand
+
+                                        befehl = verbindung.CreateCommand()
+                                        befehl.CommandText = "INSERT INTO daten (datum, name, aktiv, leerlauf) VALUES (@datum, @name, @aktiv, @leerlauf)"
+
+                                        befehl.Parameters.AddWithValue("@datum", Now.ToString("yyyy-MM-dd HH:mm:ss"))
+                                        befehl.Parameters.AddWithValue("@name", username)
+                                        befehl.Parameters.AddWithValue("@aktiv", aktivstatus)
+                                        befehl.Parameters.AddWithValue("@leerlauf", umrechnung)
+
+                                        befehl.ExecuteNonQuery()
+
+                                        befehl.Dispose()
+
+                                    Catch ex As Exception
+                                        MsgBox(ex.Message)
+
+                                    End Try
+
+                                End If
+
+                            End If
+
+
+                            spalte = spalte + 1
+                        End If
                     End If
-                End If
 
+                Next
             Next
-        Next
-        verbindung.Close()
+        Finally
+            verbindung.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -294,6 +297,7 @@ Public Class Form1
 
                     dt.Rows.Add(row)
                 End While
+                reader.Close()
 
                 befehl.Dispose()
 
@@ -399,6 +403,7 @@ Public Class Form1
 
                 dt.Rows.Add(row)
             End While
+            reader.Close()
 
             befehl.Dispose()
 
@@ -451,6 +456,7 @@ Public Class Form1
             befehl.ExecuteNonQuery()
 
         Catch ex As Exception
+            MsgBox(ex.Message)
             verbindung.Close()
         End Try
         verbindung.Close()
@@ -530,6 +536,7 @@ Public Class Form1
 
                 dt.Rows.Add(row)
             End While
+            reader.Close()
 
             befehl.Dispose()
 
