@@ -15,13 +15,11 @@ Public Class Form1
     ''' Each call adds one row per session, so the charts read each stored row as one minute.
     ''' </summary>
     Public Sub messen()
-        Dim argumente2 As String = ""
-
         Dim MyProcess As New Process With {
             .StartInfo = New ProcessStartInfo With {
                 .FileName = "quser.exe",
                 .CreateNoWindow = True,
-                .Arguments = argumente2,
+                .Arguments = "",
                 .RedirectStandardOutput = True,
                 .UseShellExecute = False
             },
@@ -60,21 +58,19 @@ Public Class Form1
                 aktivstatus = "inaktiv"
                 username = ""
 
-                Dim stringx As String
-                stringx = zeilen(i)
                 Dim spalte As Integer
                 spalte = 0
 
                 Dim Erfassungsstring As String
                 ' The current session's line starts with ">", which would otherwise stick to the user
                 ' name.
-                Erfassungsstring = stringx.Replace(">", "").Trim
+                Erfassungsstring = zeilen(i).Replace(">", "").Trim
 
                 ' Runs of spaces give empty cells, which are skipped, so spalte counts only real
                 ' columns.
                 Dim Zelle As String() = Erfassungsstring.Split(" ")
 
-                Dim Tage() As String
+                Dim teile() As String
                 Dim umrechnung As Integer
                 umrechnung = 0
 
@@ -109,18 +105,18 @@ Public Class Form1
                                 ElseIf leerlauf.Contains("+") Then
                                     ' "D+H:MM" is days plus hours and minutes, e.g. "1+02:30" gives
                                     ' 1*1440 + 2*60 + 30 = 1590 minutes.
-                                    Tage = Split(leerlauf, "+")
-                                    If Tage(0) Is Nothing Then
+                                    teile = Split(leerlauf, "+")
+                                    If teile(0) Is Nothing Then
                                     Else
-                                        umrechnung = CInt(Tage(0)) * 24 * 60
+                                        umrechnung = CInt(teile(0)) * 24 * 60
                                     End If
-                                    Tage = Split(Tage(1), ":")
-                                    umrechnung = umrechnung + (CInt(Tage(0)) * 60) + CInt(Tage(1))
+                                    teile = Split(teile(1), ":")
+                                    umrechnung = umrechnung + (CInt(teile(0)) * 60) + CInt(teile(1))
                                 ElseIf (leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
                                     ' "H:MM", e.g. "2:05" gives 125 minutes. A bare number is already
                                     ' minutes.
-                                    Tage = Split(leerlauf, ":")
-                                    umrechnung = (CInt(Tage(0)) * 60) + CInt(Tage(1))
+                                    teile = Split(leerlauf, ":")
+                                    umrechnung = (CInt(teile(0)) * 60) + CInt(teile(1))
                                 ElseIf (Not leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
                                     umrechnung = CInt(leerlauf)
                                 End If
@@ -157,16 +153,16 @@ Public Class Form1
                                 leerlauf = Zelle(s)
 
                                 If leerlauf.Contains("+") Then
-                                    Tage = Split(leerlauf, "+")
-                                    If Tage(0) Is Nothing Then
+                                    teile = Split(leerlauf, "+")
+                                    If teile(0) Is Nothing Then
                                     Else
-                                        umrechnung = CInt(Tage(0)) * 24 * 60
+                                        umrechnung = CInt(teile(0)) * 24 * 60
                                     End If
-                                    Tage = Split(Tage(1), ":")
-                                    umrechnung = umrechnung + (CInt(Tage(0)) * 60) + CInt(Tage(1))
+                                    teile = Split(teile(1), ":")
+                                    umrechnung = umrechnung + (CInt(teile(0)) * 60) + CInt(teile(1))
                                 ElseIf (leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
-                                    Tage = Split(leerlauf, ":")
-                                    umrechnung = (CInt(Tage(0)) * 60) + CInt(Tage(1))
+                                    teile = Split(leerlauf, ":")
+                                    umrechnung = (CInt(teile(0)) * 60) + CInt(teile(1))
                                 ElseIf (Not leerlauf.Contains(":") And Not leerlauf.Contains("+")) Then
                                     umrechnung = CInt(leerlauf)
                                 End If
