@@ -326,21 +326,21 @@ Public Class Form1
                 ' by one space; the label shows time before date.
                 lbl_Enddatum.Text = datum(1) & " " & datum(0)
 
-                Dim nochLeerlauf As Integer
-                nochLeerlauf = 1
+                Dim aktiv As Integer
+                aktiv = 1
                 For s = 0 To dt.Rows.Count - 1
                     ' Any idle minutes count the reading as idle; active minutes are the row count
                     ' minus these.
                     If dt.Rows(s).Item(4) > 0 Then
-                        nochLeerlauf = 0
+                        aktiv = 0
                         leerlaufzeit = leerlaufzeit + 1
                     End If
 
                     Dim zeit() As String
 
                     zeit = dt.Rows(s).Item(1).split(" ")
-                    Chart1.Series("Series1").Points.AddXY(zeit(1), nochLeerlauf)
-                    nochLeerlauf = 1
+                    Chart1.Series("Series1").Points.AddXY(zeit(1), aktiv)
+                    aktiv = 1
                 Next
                 Chart1.Series("Series1").ChartType = DataVisualization.Charting.SeriesChartType.Area
                 Chart1.Series("Series1").IsVisibleInLegend = False
@@ -548,11 +548,8 @@ Public Class Form1
 
 
         Try
-            Dim datum() As String
-            datum = dt.Rows(0).Item(1).split(" ")
             lbl_Startdatum.Text = dt.Rows(0).Item(1)
 
-            datum = dt.Rows(dt.Rows.Count - 1).Item(1).split(" ")
             lbl_Enddatum.Text = dt.Rows(dt.Rows.Count - 1).Item(1)
 
 
@@ -563,33 +560,32 @@ Public Class Form1
             Chart1.ChartAreas(0).AxisX.Interval = 1
 
             For i = 0 To ComboBox_Name.Items.Count - 1
-                Dim benuzername As String
-                benuzername = ComboBox_Name.Items(i).ToString
+                Dim benutzername As String
+                benutzername = ComboBox_Name.Items(i).ToString
 
-                Dim leerlauf As Integer
-                leerlauf = 0
+                Dim aktiv As Integer
+                aktiv = 0
                 Dim anzahl As Integer
                 anzahl = 0
 
                 For s = 0 To dt.Rows.Count - 1
-                    If dt.Rows(s).Item(2).ToString = benuzername Then
+                    If dt.Rows(s).Item(2).ToString = benutzername Then
                         anzahl = anzahl + 1
-                        ' Counts readings with idle 0, that is active minutes, even though the
-                        ' variable is named leerlauf.
+                        ' Counts readings with idle 0, that is active minutes.
                         If dt.Rows(s).Item(4) = 0 Then
-                            leerlauf = leerlauf + 1
+                            aktiv = aktiv + 1
                         End If
                     End If
                 Next
                 Dim ermittelteaktivität As Double
                 ermittelteaktivität = 0
                 If anzahl > 0 Then
-                    ' The expression reduces to leerlauf / geltungsbereich * 100, e.g. 300 active
+                    ' The expression reduces to aktiv / geltungsbereich * 100, e.g. 300 active
                     ' readings over 1440 minutes give 20.8%. Users without readings stay at 0.
-                    ermittelteaktivität = Math.Round(((geltungsbereich - (geltungsbereich - leerlauf)) / geltungsbereich) * 100, 1)
+                    ermittelteaktivität = Math.Round(((geltungsbereich - (geltungsbereich - aktiv)) / geltungsbereich) * 100, 1)
                 End If
 
-                Chart1.Series("Series1").Points.AddXY(benuzername & " (" & ermittelteaktivität & "%)", ermittelteaktivität)
+                Chart1.Series("Series1").Points.AddXY(benutzername & " (" & ermittelteaktivität & "%)", ermittelteaktivität)
 
             Next
             Chart1.Series("Series1").LegendText = "% Aktiv im ausgewähltem Zeitraum."
